@@ -207,6 +207,18 @@ Partial Public Class DraviTro
         End If
     End Sub
 
+    ''' <summary>
+    ''' NetworkChange raises these off the UI thread, so they only set the flag that Timer_Tick
+    ''' reads.
+    ''' </summary>
+    Private Sub AddressChangedCallback(ByVal sender As Object, ByVal e As EventArgs)
+        ConfigurationChanged = True
+    End Sub
+
+    Private Sub NetworkAvailabilityChangedCallback(ByVal sender As Object, ByVal e As NetworkAvailabilityEventArgs)
+        ConfigurationChanged = True
+    End Sub
+
     Private Sub GetAPListButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GetAPListButton.Click
         GetAPList()
     End Sub
