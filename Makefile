@@ -9,6 +9,8 @@ export MONO_IOMAP := all
 .PHONY: build test start
 
 build:
+	mkdir -p stubs/bin
+	gcc -shared -fPIC -O2 -o stubs/bin/libwlanapi.so stubs/wlanapi/wlanapi.c
 	dotnet build tests/DraviTro.Tests/DraviTro.Tests.vbproj
 
 test: build

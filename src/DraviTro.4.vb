@@ -7,6 +7,7 @@ Imports System.Management
 Imports System.Text
 Imports System.ServiceProcess
 Imports System.Runtime.InteropServices
+Imports DraviTro.NativeWifi
 
 Partial Public Class DraviTro
     Inherits System.Windows.Forms.Form
@@ -461,6 +462,173 @@ Partial Public Class DraviTro
             WLC.Enabled = True
         End If
     End Sub
+
+    ''' <summary>
+    ''' Disconnect leaves the selected SSID on whichever interface is connected to it. Connect sets
+    ''' a profile for it, made from the details shown, and connects with it.
+    ''' </summary>
+    Private Sub ConnectButton_Click(sender As Object, e As EventArgs) Handles ConnectButton.Click
+        Dim ssid As String = SelectedWiFiGroup.Text
+        Dim message As String
+        ConnectButton.Enabled = False
+        Try
+            Dim client As New WlanClient()
+            If ConnectButton.Text = "Disconnect" Then
+                For Each wlanIface As WlanClient.WlanInterface In client.Interfaces
+                    Try
+                        If System.Text.Encoding.UTF8.GetString(wlanIface.CurrentConnection.wlanAssociationAttributes.dot11Ssid.SSID).Replace(vbNullChar, "") = ssid Then
+                            wlanIface.Disconnect()
+                        End If
+                    Catch
+                    End Try
+                Next
+                If SystemLocale.Name = "zh-CN" Then
+                    message = "已断开" & ssid
+                Else
+                    message = "Disconnected from " & ssid & "."
+                End If
+            Else
+                Dim profileXml As String = MakeProfile(ssid)
+                Dim bssType As Wlan.Dot11BssType = If(WiFiList.Items.Item(ssid).SubItems(1).Text = "Independent", Wlan.Dot11BssType.Independent, Wlan.Dot11BssType.Infrastructure)
+                Dim lastError As String = ""
+                For Each wlanIface As WlanClient.WlanInterface In client.Interfaces
+                    Try
+                        wlanIface.SetProfile(profileXml)
+                        wlanIface.Connect(bssType, ssid)
+                        lastError = Nothing
+                        Exit For
+                    Catch ex As Exception
+                        lastError = ex.Message
+                    End Try
+                Next
+                If lastError Is Nothing Then
+                    If SystemLocale.Name = "zh-CN" Then
+                        message = "连接到" & ssid
+                    Else
+                        message = "Connected to " & ssid & "."
+                    End If
+                ElseIf SystemLocale.Name = "zh-CN" Then
+                    message = "连接" & ssid & "失败：" & lastError
+                Else
+                    message = "Connection to " & ssid & " failed: " & lastError
+                End If
+            End If
+        Catch ex As Exception
+            message = ex.Message
+        End Try
+
+        GetAPList()
+        If WiFiList.Items.ContainsKey(ssid) Then
+            DisplayDetails(ssid, False)
+        End If
+        ConnectButton.Enabled = True
+        StatusLabel.Text = message
+    End Sub
+
+    ''' <summary>
+    ''' A WLAN profile (Microsoft's WLANProfile schema) for the SSID, from the authentication and
+    ''' encryption shown, the key where the key box is enabled, and for 802.1X networks the
+    ''' security type, VSC (validate the server certificate) and WLC (Windows logon credentials).
+    ''' </summary>
+    Private Function MakeProfile(ByVal ssid As String) As String
+        Dim authentication As String
+        Dim encryption As String
+        Select Case Security.Text
+            Case "Open" : authentication = "open"
+            Case "Shared Key" : authentication = "shared"
+            Case "WPA Enterprise" : authentication = "WPA"
+            Case "WPAPSK", "WPA-None" : authentication = "WPAPSK"
+            Case "WPA2 Enterprise" : authentication = "WPA2"
+            Case Else : authentication = "WPA2PSK"
+        End Select
+        Select Case CryptoType
+            Case "None" : encryption = "none"
+            Case "WEP", "WEP 104", "WEP Any" : encryption = "WEP"
+            Case "TKIP", "WPA" : encryption = "TKIP"
+            Case Else : encryption = "AES"
+        End Select
+        Dim useOneX As Boolean = (authentication = "WPA" Or authentication = "WPA2")
+        Dim independent As Boolean = WiFiList.Items.Item(ssid).SubItems(1).Text = "Independent"
+
+        Dim sharedKey As XElement = Nothing
+        If NetworkKey.Enabled Then
+            sharedKey = <sharedKey xmlns="http://www.microsoft.com/networking/WLAN/profile/v1">
+                            <keyType><%= If(encryption = "WEP", "networkKey", "passPhrase") %></keyType>
+                            <protected>false</protected>
+                            <keyMaterial><%= NetworkKey.Text %></keyMaterial>
+                        </sharedKey>
+        End If
+
+        Dim oneX As XElement = Nothing
+        If useOneX Then
+            Dim method As XElement
+            If SecurityType.Text = "EAP-TLS" Then
+                method = <Eap xmlns="http://www.microsoft.com/provisioning/BaseEapConnectionPropertiesV1">
+                             <Type>13</Type>
+                             <EapType xmlns="http://www.microsoft.com/provisioning/EapTlsConnectionPropertiesV1">
+                                 <CredentialsSource><CertificateStore><SimpleCertSelection>true</SimpleCertSelection></CertificateStore></CredentialsSource>
+                                 <ServerValidation><DisableUserPromptForServerValidation>false</DisableUserPromptForServerValidation><ServerNames></ServerNames></ServerValidation>
+                                 <DifferentUsername>false</DifferentUsername>
+                                 <PerformServerValidation xmlns="http://www.microsoft.com/provisioning/EapTlsConnectionPropertiesV2"><%= VSC.Checked.ToString.ToLower %></PerformServerValidation>
+                                 <AcceptServerName xmlns="http://www.microsoft.com/provisioning/EapTlsConnectionPropertiesV2">false</AcceptServerName>
+                             </EapType>
+                         </Eap>
+            Else
+                method = <Eap xmlns="http://www.microsoft.com/provisioning/BaseEapConnectionPropertiesV1">
+                             <Type>25</Type>
+                             <EapType xmlns="http://www.microsoft.com/provisioning/MsPeapConnectionPropertiesV1">
+                                 <ServerValidation><DisableUserPromptForServerValidation>false</DisableUserPromptForServerValidation><TrustedRootCA></TrustedRootCA></ServerValidation>
+                                 <FastReconnect>true</FastReconnect>
+                                 <InnerEapOptional>false</InnerEapOptional>
+                                 <Eap xmlns="http://www.microsoft.com/provisioning/BaseEapConnectionPropertiesV1">
+                                     <Type>26</Type>
+                                     <EapType xmlns="http://www.microsoft.com/provisioning/MsChapV2ConnectionPropertiesV1">
+                                         <UseWinLogonCredentials><%= WLC.Checked.ToString.ToLower %></UseWinLogonCredentials>
+                                     </EapType>
+                                 </Eap>
+                                 <EnableQuarantineChecks>false</EnableQuarantineChecks>
+                                 <RequireCryptoBinding>false</RequireCryptoBinding>
+                                 <PeapExtensions>
+                                     <PerformServerValidation xmlns="http://www.microsoft.com/provisioning/MsPeapConnectionPropertiesV2"><%= VSC.Checked.ToString.ToLower %></PerformServerValidation>
+                                     <AcceptServerName xmlns="http://www.microsoft.com/provisioning/MsPeapConnectionPropertiesV2">false</AcceptServerName>
+                                 </PeapExtensions>
+                             </EapType>
+                         </Eap>
+            End If
+            oneX = <OneX xmlns="http://www.microsoft.com/networking/OneX/v1">
+                       <EAPConfig>
+                           <EapHostConfig xmlns="http://www.microsoft.com/provisioning/EapHostConfig">
+                               <EapMethod>
+                                   <Type xmlns="http://www.microsoft.com/provisioning/EapCommon"><%= If(SecurityType.Text = "EAP-TLS", 13, 25) %></Type>
+                                   <VendorId xmlns="http://www.microsoft.com/provisioning/EapCommon">0</VendorId>
+                                   <VendorType xmlns="http://www.microsoft.com/provisioning/EapCommon">0</VendorType>
+                                   <AuthorId xmlns="http://www.microsoft.com/provisioning/EapCommon">0</AuthorId>
+                               </EapMethod>
+                               <Config xmlns="http://www.microsoft.com/provisioning/EapHostConfig"><%= method %></Config>
+                           </EapHostConfig>
+                       </EAPConfig>
+                   </OneX>
+        End If
+
+        Dim profile As XElement = <WLANProfile xmlns="http://www.microsoft.com/networking/WLAN/profile/v1">
+                                      <name><%= ssid %></name>
+                                      <SSIDConfig><SSID><name><%= ssid %></name></SSID></SSIDConfig>
+                                      <connectionType><%= If(independent, "IBSS", "ESS") %></connectionType>
+                                      <connectionMode><%= If(independent, "manual", "auto") %></connectionMode>
+                                      <MSM>
+                                          <security>
+                                              <authEncryption>
+                                                  <authentication><%= authentication %></authentication>
+                                                  <encryption><%= encryption %></encryption>
+                                                  <useOneX><%= useOneX.ToString.ToLower %></useOneX>
+                                              </authEncryption>
+                                              <%= sharedKey %>
+                                              <%= oneX %>
+                                          </security>
+                                      </MSM>
+                                  </WLANProfile>
+        Return "<?xml version=""1.0""?>" & vbCrLf & profile.ToString
+    End Function
 #End Region
 
 #Region "listview"

@@ -36,6 +36,18 @@ Namespace NativeWifi
         End Function
 
         <DllImport("wlanapi.dll")>
+        Public Shared Function WlanSetProfile(clientHandle As IntPtr, ByRef interfaceGuid As Guid, flags As Integer, <MarshalAs(UnmanagedType.LPWStr)> profileXml As String, <MarshalAs(UnmanagedType.LPWStr)> allUserProfileSecurity As String, overwrite As Boolean, pReserved As IntPtr, ByRef reasonCode As Integer) As Integer
+        End Function
+
+        <DllImport("wlanapi.dll")>
+        Public Shared Function WlanConnect(clientHandle As IntPtr, ByRef interfaceGuid As Guid, ByRef connectionParameters As WlanConnectionParameters, pReserved As IntPtr) As Integer
+        End Function
+
+        <DllImport("wlanapi.dll")>
+        Public Shared Function WlanDisconnect(clientHandle As IntPtr, ByRef interfaceGuid As Guid, pReserved As IntPtr) As Integer
+        End Function
+
+        <DllImport("wlanapi.dll")>
         Public Shared Sub WlanFreeMemory(pMemory As IntPtr)
         End Sub
 
@@ -167,6 +179,21 @@ Namespace NativeWifi
             Public wlanAssociationAttributes As WlanAssociationAttributes
         End Structure
 
+        ''' <summary>
+        ''' WLAN_CONNECTION_PARAMETERS for a connection with a profile
+        ''' (wlan_connection_mode_profile, 0).
+        ''' </summary>
+        <StructLayout(LayoutKind.Sequential)>
+        Public Structure WlanConnectionParameters
+            Public wlanConnectionMode As Integer
+            <MarshalAs(UnmanagedType.LPWStr)>
+            Public profile As String
+            Public dot11SsidPtr As IntPtr
+            Public desiredBssidListPtr As IntPtr
+            Public dot11BssType As Dot11BssType
+            Public flags As UInteger
+        End Structure
+
     End Class
 
     ''' <summary>
@@ -250,6 +277,26 @@ Namespace NativeWifi
                     Wlan.WlanFreeMemory(listPtr)
                 End Try
             End Function
+
+            ''' <summary>
+            ''' Keeps a profile (WLANProfile XML) for this interface, replacing one of the same name.
+            ''' </summary>
+            Public Sub SetProfile(profileXml As String)
+                Dim reasonCode As Integer
+                Wlan.ThrowIfError(Wlan.WlanSetProfile(client.clientHandle, info.interfaceGuid, 0, profileXml, Nothing, True, IntPtr.Zero, reasonCode))
+            End Sub
+
+            ''' <summary>
+            ''' Connects with a kept profile.
+            ''' </summary>
+            Public Sub Connect(bssType As Wlan.Dot11BssType, profile As String)
+                Dim parameters As New Wlan.WlanConnectionParameters With {.wlanConnectionMode = 0, .profile = profile, .dot11BssType = bssType}
+                Wlan.ThrowIfError(Wlan.WlanConnect(client.clientHandle, info.interfaceGuid, parameters, IntPtr.Zero))
+            End Sub
+
+            Public Sub Disconnect()
+                Wlan.ThrowIfError(Wlan.WlanDisconnect(client.clientHandle, info.interfaceGuid, IntPtr.Zero))
+            End Sub
 
         End Class
 
