@@ -1,7 +1,6 @@
 # DraviTro: build, test and start under Mono. The stand-ins in stubs/ take the place of what this
 # machine lacks (see README.md): MONO_PATH and LD_LIBRARY_PATH point Mono at stubs/bin.
 STUBS := $(CURDIR)/stubs/bin
-TESTS := $(CURDIR)/tests/DraviTro.Tests/bin/Debug/net48
 export MONO_PATH := $(STUBS)
 export LD_LIBRARY_PATH := $(STUBS)
 export MONO_IOMAP := all
@@ -14,7 +13,7 @@ build:
 	dotnet build tests/DraviTro.Tests/DraviTro.Tests.vbproj
 
 test: build
-	cd $(TESTS) && mono xunit.console.exe DraviTro.Tests.dll -noappdomain
+	bash tests/run
 
 # The stand-ins work on a fresh copy of stubs/data.
 start: build

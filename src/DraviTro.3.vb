@@ -200,9 +200,11 @@ Partial Public Class DraviTro
             End If
 
         End If
-        ' DiagnosticFinished is shared. It re-enables the button once and is then reset.
+        ' DiagnosticFinished is shared. It re-enables the button once and is then reset, and the
+        ' results can be saved from then on.
         If DiagnosticFinished Then
             DiagnoseButton.Enabled = True
+            SaveResultsButton.Enabled = True
             DiagnosticFinished = False
         End If
     End Sub

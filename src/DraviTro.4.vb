@@ -61,6 +61,43 @@ Partial Public Class DraviTro
         End If
     End Sub
 
+    ''' <summary>
+    ''' One row per test, shown as running until its Pinger thread puts the result in that row. A
+    ''' field that holds N/A or nothing is handed on as an empty host, which Pinger shows as N/A.
+    ''' </summary>
+    Private Sub DiagnoseButton_Click(sender As Object, e As EventArgs) Handles DiagnoseButton.Click
+        Dim names() As String
+        Dim hosts() As String = {SW_DefaultGateway.Text, SW_DNS1.Text, SW_DNS2.Text, ISPHomepage.Text.Trim, InternetHost.Text.Trim}
+        If SystemLocale.Name = "zh-CN" Then
+            names = {"默认网关", "DNS 1", "DNS 2", "ISP主页", "互联网主机"}
+        Else
+            names = {"Default Gateway", "DNS 1", "DNS 2", "ISP Home Page", "Internet Host"}
+        End If
+        DiagnoseButton.Enabled = False
+        TestList.Items.Clear()
+        ' Every thread is counted before the first one starts, so none can bring the count to zero
+        ' early.
+        DiagnosticFinished = False
+        DiagnosticThreadCount = names.Length
+        For i As Integer = 0 To names.Length - 1
+            Dim lvi As New ListViewItem(names(i))
+            lvi.Name = names(i)
+            lvi.ImageIndex = 1
+            lvi.SubItems.Add(IIf(SystemLocale.Name = "zh-CN", "正在测试...", "Testing..."))
+            TestList.Items.Add(lvi)
+        Next
+        For i As Integer = 0 To names.Length - 1
+            Dim MyPingInstance As PingInstance
+            MyPingInstance.Host = IIf(hosts(i) = "N/A", "", hosts(i))
+            MyPingInstance.Message = names(i)
+            MyPingInstance.FormHandle = Me
+            MyPingInstance.item = i
+            Dim thread As New Threading.Thread(AddressOf New Pinger(MyPingInstance).PingThread)
+            thread.IsBackground = True
+            thread.Start()
+        Next
+    End Sub
+
     Private Function GetListView(lv As ListView) As String
         Dim strText As New System.Text.StringBuilder
         Dim iCol As Integer, iRow As Integer, iRational As Integer
