@@ -188,6 +188,8 @@ Partial Public Class DraviTro
             ' If writing fails after the rename, only the .old.ini copy holds the previous
             ' settings, and False is returned.
             Dim file As New System.IO.StreamWriter(sINIFileOrig)
+            ' sGetINI splits lines on CRLF only, whatever the platform's own line end is.
+            file.NewLine = vbCrLf
             ' Write settings to file.
             file.WriteLine("[DraviTro]")
             file.WriteLine("ISPHomepage=" & ISPHomepage.Text.Trim)
@@ -435,6 +437,21 @@ Partial Public Class DraviTro
         End If
     End Sub
 
+    ''' <summary>
+    ''' The list is owner drawn, so each part is drawn here, the default way.
+    ''' </summary>
+    Private Sub CachedCredentialsList_DrawColumnHeader(sender As Object, e As DrawListViewColumnHeaderEventArgs) Handles CachedCredentialsList.DrawColumnHeader
+        e.DrawDefault = True
+    End Sub
+
+    Private Sub CachedCredentialsList_DrawItem(sender As Object, e As DrawListViewItemEventArgs) Handles CachedCredentialsList.DrawItem
+        e.DrawDefault = True
+    End Sub
+
+    Private Sub CachedCredentialsList_DrawSubItem(sender As Object, e As DrawListViewSubItemEventArgs) Handles CachedCredentialsList.DrawSubItem
+        e.DrawDefault = True
+    End Sub
+
 #End Region
 
 #Region "Disabler"
@@ -446,12 +463,14 @@ Partial Public Class DraviTro
         For Each adapter As ManagementObject In objSearcher.Get
             If DirectCast(adapter.Item("Name"), String) = WirelessInterface.Text Then
                 If DisableButton.Text = "Enable" Or DisableButton.Text = "启用" Then
-                    DisableButton.Text = "禁用"
+                    adapter.InvokeMethod("Enable", Nothing)
                 Else
-                    DisableButton.Text = "启用"
+                    adapter.InvokeMethod("Disable", Nothing)
                 End If
             End If
         Next
+        ' Shows the adapter's new state: the caption in the user's language and its image.
+        WirelessInterface_SelectedIndexChanged(sender, e)
         DisableButton.Enabled = True
     End Sub
 

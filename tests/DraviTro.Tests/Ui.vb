@@ -70,10 +70,11 @@ Public Module Ui
     End Function
 
     ''' <summary>
-    ''' Opens a new main window as the program does, through its default instance, on fresh data.
+    ''' Opens a new main window as the program does, through its default instance, on fresh data
+    ''' unless the data of the last one is kept (a restart).
     ''' </summary>
-    Public Function OpenMain() As Global.DraviTro.DraviTro
-        FreshData()
+    Public Function OpenMain(Optional restart As Boolean = False) As Global.DraviTro.DraviTro
+        If Not restart Then FreshData()
         Return Run(Function()
                        Global.DraviTro.My.MyProject.Forms.DraviTro = Nothing
                        Dim form = Global.DraviTro.My.MyProject.Forms.DraviTro
