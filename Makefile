@@ -10,6 +10,7 @@ export MONO_IOMAP := all
 build:
 	mkdir -p stubs/bin
 	gcc -shared -fPIC -O2 -o stubs/bin/libwlanapi.so stubs/wlanapi/wlanapi.c
+	gcc -shared -fPIC -O2 -o stubs/bin/libBcrypt.so stubs/bcrypt/bcrypt.c
 	dotnet build tests/DraviTro.Tests/DraviTro.Tests.vbproj
 
 test: build

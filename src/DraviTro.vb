@@ -120,7 +120,7 @@ Partial Public Class DraviTro
     ''' BCryptFreeBuffer, not by managed code.
     ''' </summary>
     Private Declare Unicode Function BCryptEnumContextFunctions Lib "Bcrypt.dll" (dwTable As UInteger,
-    pszContext As String,
+    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)> pszContext As String,
     dwInterface As UInteger,
     ByRef pcbBuffer As UInteger,
     ByRef ppBuffer As System.IntPtr) As UInteger
@@ -133,16 +133,16 @@ Partial Public Class DraviTro
 
     ' Add function
     Private Declare Unicode Function BCryptAddContextFunction Lib "Bcrypt.dll" (dwTable As UInteger,
-        pszContext As String,
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)> pszContext As String,
         dwInterface As UInteger,
-        pszFunction As String,
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)> pszFunction As String,
         dwPosition As UInteger) As UInteger
 
     ' Remove function
     Private Declare Unicode Function BCryptRemoveContextFunction Lib "Bcrypt.dll" (dwTable As UInteger,
-        pszContext As String,
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)> pszContext As String,
         dwInterface As UInteger,
-        pszFunction As String) As UInteger
+        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPWStr)> pszFunction As String) As UInteger
 
 
     ''' <summary>
