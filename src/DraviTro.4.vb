@@ -546,18 +546,19 @@ Partial Public Class DraviTro
             Else
                 Dim profileXml As String = MakeProfile(ssid)
                 Dim bssType As Wlan.Dot11BssType = If(WiFiList.Items.Item(ssid).SubItems(1).Text = "Independent", Wlan.Dot11BssType.Independent, Wlan.Dot11BssType.Infrastructure)
+                Dim connected As Boolean = False
                 Dim lastError As String = ""
                 For Each wlanIface As WlanClient.WlanInterface In client.Interfaces
                     Try
                         wlanIface.SetProfile(profileXml)
                         wlanIface.Connect(bssType, ssid)
-                        lastError = Nothing
+                        connected = True
                         Exit For
                     Catch ex As Exception
                         lastError = ex.Message
                     End Try
                 Next
-                If lastError Is Nothing Then
+                If connected Then
                     If SystemLocale.Name = "zh-CN" Then
                         message = "连接到" & ssid
                     Else

@@ -98,7 +98,8 @@ Public Class SettingsTests
                 End Sub)
             WaitFor(Function() drawnByDefault)
             Run(Sub()
-                    form.CachedCredentialsList.Items(0).Selected = True
+                    Invoke(form, "CachedCredentialsList_KeyDown", form.CachedCredentialsList, New KeyEventArgs(Keys.Control Or Keys.A))
+                    Assert.True(form.CachedCredentialsList.Items(0).Selected)
                     Invoke(form, "DeleteCredentialButton_Click", form.DeleteCredentialButton, EventArgs.Empty)
                     Assert.Empty(form.CachedCredentialsList.Items)
                     Assert.Equal("Can not found any cached credential", form.StatusLabel.Text)
