@@ -5,9 +5,9 @@ Public Class DiagnosticTests
     Private Shared Function Connect(ssid As String, key As String) As Global.DraviTro.DraviTro
         Dim form = OpenMain()
         Run(Sub()
-                form.WiFiList.Items(ssid).Selected = True
+                Choose(form, ssid)
                 form.NetworkKey.Text = key
-                Invoke(form, "ConnectButton_Click", form.ConnectButton, EventArgs.Empty)
+                ClickConnect(form)
                 Assert.Equal("Disconnect", form.ConnectButton.Text)
             End Sub)
         Return form

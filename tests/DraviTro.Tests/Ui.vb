@@ -84,6 +84,18 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' Selects just that network in the list, as a click on its row does.
+    ''' </summary>
+    Public Sub Choose(form As Global.DraviTro.DraviTro, ssid As String)
+        form.WiFiList.SelectedItems.Clear()
+        form.WiFiList.Items(ssid).Selected = True
+    End Sub
+
+    Public Sub ClickConnect(form As Global.DraviTro.DraviTro)
+        Invoke(form, "ConnectButton_Click", form.ConnectButton, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
     ''' Calls one of the form's private handlers or methods, as the control's event would.
     ''' </summary>
     Public Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object

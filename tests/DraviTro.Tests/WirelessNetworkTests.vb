@@ -8,15 +8,6 @@ Public Class WirelessNetworkTests
         Return list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
     End Function
 
-    Private Shared Sub Choose(form As Global.DraviTro.DraviTro, ssid As String)
-        form.WiFiList.SelectedItems.Clear()
-        form.WiFiList.Items(ssid).Selected = True
-    End Sub
-
-    Private Shared Sub ClickConnect(form As Global.DraviTro.DraviTro)
-        Invoke(form, "ConnectButton_Click", form.ConnectButton, EventArgs.Empty)
-    End Sub
-
     <Fact>
     Public Sub ListsEveryNetworkInRangeAndSortsByAClickedColumn()
         Dim form = OpenMain()
