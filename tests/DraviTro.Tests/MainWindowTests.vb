@@ -33,6 +33,15 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub FileExitClosesTheMainWindow()
+        Dim form = OpenMain()
+        Run(Sub()
+                form.ExitToolStripMenuItem.PerformClick()
+                Assert.True(form.IsDisposed)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TimerTickAfterANetworkChangeRebuildsTheInterfaceList()
         Dim form = OpenMain()
         Run(Sub()

@@ -102,6 +102,31 @@ Public Class WirelessNetworkTests
         Assert.DoesNotContain(profile.Descendants, Function(d) d.Name.LocalName = "sharedKey")
     End Sub
 
+    ''' <summary>
+    ''' tests/run maps www.google.com to 127.0.0.1, so the hotspot check reaches this listener.
+    ''' </summary>
+    <Fact>
+    Public Sub AHotspotIsARedirectToAnotherHost()
+        Dim form = OpenMain()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 80)
+        listener.Start()
+        Try
+            For Each answer In {"302 Found" & vbCrLf & "Location: http://login.example/", "200 OK"}
+                Dim server = Threading.Tasks.Task.Run(Sub()
+                                                          Using client = listener.AcceptTcpClient(), stream = client.GetStream()
+                                                              stream.Read(New Byte(4095) {}, 0, 4096)
+                                                              Dim reply = Text.Encoding.ASCII.GetBytes("HTTP/1.0 " & answer & vbCrLf & vbCrLf)
+                                                              stream.Write(reply, 0, reply.Length)
+                                                          End Using
+                                                      End Sub)
+                Assert.Equal(If(answer.StartsWith("302"), "login.example", ""), Invoke(form, "GetHotSpot"))
+                Assert.True(server.Wait(TimeSpan.FromSeconds(10)))
+            Next
+        Finally
+            listener.Stop()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AnInterfaceWithNoConnectionHasNoCurrentConnection()
         FreshData()
