@@ -96,11 +96,10 @@ Partial Public Class DraviTro
             Dim CBListViewItem As New System.Windows.Forms.ListViewItem
             Try
                 If MyPingInstance.Host <> "" Then
-                    ' The Boolean result of Ping is not checked. Only an exception leads to the
-                    ' red Failed row, so unanswered pings still count toward the average.
+                    ' A ping that is not answered throws too, so the host gets the red Failed row.
                     For iTimes = 1 To 10
                         Dim time0 As DateTime = Now
-                        My.Computer.Network.Ping(MyPingInstance.Host)
+                        If Not My.Computer.Network.Ping(MyPingInstance.Host) Then Throw New System.Net.NetworkInformation.PingException(MyPingInstance.Host)
                         Dim span As TimeSpan = (Now - time0)
                         Dim uiTime As Integer = CInt(span.TotalMilliseconds)
                         total += uiTime

@@ -21,7 +21,8 @@ Public Class DiagnosticTests
     Public Sub DiagnosePingsEachHostAndShowsItsResult()
         Dim form = Connect("HomeNet", "correct horse battery")
         Run(Sub()
-                form.ISPHomepage.Text = ""
+                ' An address of the test's own network that no one answers.
+                form.ISPHomepage.Text = "10.200.0.3"
                 form.InternetHost.Text = "host.invalid"
                 Assert.True(form.DiagnoseButton.Enabled)
                 Assert.False(form.SaveResultsButton.Enabled)
@@ -34,9 +35,9 @@ Public Class DiagnosticTests
                 Assert.Matches("^Default Gateway\|\d+ ms \(10\.200\.0\.1\)$", Row(form.TestList, 0))
                 Assert.Matches("^DNS 1\|\d+ ms \(127\.0\.0\.1\)$", Row(form.TestList, 1))
                 Assert.Equal("DNS 2|N/A", Row(form.TestList, 2))
-                Assert.Equal("ISP Home Page|N/A", Row(form.TestList, 3))
+                Assert.Equal("ISP Home Page|Failed", Row(form.TestList, 3))
                 Assert.Equal("Internet Host|Failed", Row(form.TestList, 4))
-                Assert.Equal({2, 2, 2, 2, 3}, form.TestList.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToArray)
+                Assert.Equal({2, 2, 2, 3, 3}, form.TestList.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToArray)
                 Assert.Equal(Drawing.Color.Red, form.TestList.Items(4).ForeColor)
             End Sub)
     End Sub
