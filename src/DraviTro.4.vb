@@ -389,15 +389,15 @@ Partial Public Class DraviTro
         Dim subKey As String = "Software\Microsoft\EAPOL\UserEapInfo\" & Value.Split(":").GetValue(0)
         Dim regKey As RegistryKey = Registry.CurrentUser
 
-        Value = Value.Split(":").GetValue(1)
+        Dim ValueName As String = Value.Split(":").GetValue(1)
 
         Try
-            regKey.OpenSubKey(subKey, True).DeleteValue(Value)
+            regKey.OpenSubKey(subKey, True).DeleteValue(ValueName)
 
             If SystemLocale.Name = "zh-CN" Then
-                StatusLabel.Text = CachedCredentialsList.SelectedItems.Item(0).SubItems(1).Text & "删除保存的凭据"
+                StatusLabel.Text = CachedCredentialsList.Items(Value).SubItems(1).Text & "删除保存的凭据"
             Else
-                StatusLabel.Text = "Saved credentials deleted for " & CachedCredentialsList.SelectedItems.Item(0).SubItems(1).Text
+                StatusLabel.Text = "Saved credentials deleted for " & CachedCredentialsList.Items(Value).SubItems(1).Text
             End If
             GetCachedCredentials()
         Catch Ex As Exception

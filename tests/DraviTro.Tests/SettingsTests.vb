@@ -79,11 +79,13 @@ Public Class SettingsTests
                     Assert.Equal("Can not retrieve cached credentials", form.StatusLabel.Text)
                 End Sub)
 
-            Dim identity = Text.Encoding.UTF8.GetBytes("alice@corp")
-            Dim blob(19 + identity.Length) As Byte
-            blob(16) = CByte(identity.Length)
-            identity.CopyTo(blob, 20)
-            Registry.CurrentUser.CreateSubKey(eapKey & "\" & iface).SetValue("1", blob, RegistryValueKind.Binary)
+            For Each user In {"1:alice@corp", "2:bob@corp"}
+                Dim identity = Text.Encoding.UTF8.GetBytes(user.Substring(2))
+                Dim blob(19 + identity.Length) As Byte
+                blob(16) = CByte(identity.Length)
+                identity.CopyTo(blob, 20)
+                Registry.CurrentUser.CreateSubKey(eapKey & "\" & iface).SetValue(user.Substring(0, 1), blob, RegistryValueKind.Binary)
+            Next
             Dim card = Registry.LocalMachine.CreateSubKey(cardsKey & "\7")
             card.SetValue("ServiceName", iface)
             card.SetValue("Description", "Stub Wireless LAN Adapter ")
@@ -91,15 +93,14 @@ Public Class SettingsTests
             Run(Sub()
                     AddHandler form.CachedCredentialsList.DrawItem, Sub(sender As Object, e As DrawListViewItemEventArgs) drawnByDefault = e.DrawDefault
                     Invoke(form, "RefreshCredentials_Click", form.RefreshCredentials, EventArgs.Empty)
-                    Dim item = form.CachedCredentialsList.Items.Cast(Of ListViewItem).Single
-                    Assert.Equal("Stub Wireless LAN Adapter", item.Text)
-                    Assert.Equal("alice@corp", item.SubItems(1).Text)
+                    Assert.Equal({"Stub Wireless LAN Adapter alice@corp", "Stub Wireless LAN Adapter bob@corp"},
+                                 form.CachedCredentialsList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).OrderBy(Function(t) t).ToArray)
                     form.CachedCredentialsList.Refresh()
                 End Sub)
             WaitFor(Function() drawnByDefault)
             Run(Sub()
                     Invoke(form, "CachedCredentialsList_KeyDown", form.CachedCredentialsList, New KeyEventArgs(Keys.Control Or Keys.A))
-                    Assert.True(form.CachedCredentialsList.Items(0).Selected)
+                    Assert.Equal(2, form.CachedCredentialsList.SelectedItems.Count)
                     Invoke(form, "DeleteCredentialButton_Click", form.DeleteCredentialButton, EventArgs.Empty)
                     Assert.Empty(form.CachedCredentialsList.Items)
                     Assert.Equal("Can not found any cached credential", form.StatusLabel.Text)
