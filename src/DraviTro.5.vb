@@ -49,7 +49,7 @@ Partial Public Class DraviTro
             ' stopped.
             If EapHostRunning Then
                 ServiceController.Stop()
-                Threading.Thread.Sleep(500)
+                ServiceController.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped)
                 ServiceController.Start()
             Else
                 StatusLabel.Text = "EapHost service is not running."

@@ -6,7 +6,7 @@
 '   Description, NetConnectionId = its Name, ConfigManagerErrorCode = 0, or 22 while disabled.
 '   Disable and Enable only record the adapter's state in $STUB_DATA/adapters-disabled.txt; the
 '   machine's real adapter is never touched.
-' - Win32_Service: Name and State, one line "Name State" each in $STUB_DATA/services.txt.
+' - Win32_Service: Name and State, the first two fields of each line of $STUB_DATA/services.txt.
 Imports System.ComponentModel
 Imports System.Net.NetworkInformation
 Imports System.Text.RegularExpressions

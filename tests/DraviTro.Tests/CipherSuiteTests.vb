@@ -64,6 +64,8 @@ Public Class CipherSuiteTests
         Try
             Dim form = OpenMain()
             Dim services = Path.Combine(Environment.GetEnvironmentVariable("STUB_DATA"), "services.txt")
+            ' A service that takes a second to stop.
+            File.WriteAllText(services, "EapHost Running 1000" & vbLf)
             File.SetLastWriteTimeUtc(services, New Date(2020, 1, 1))
             Run(Sub()
                     Assert.Equal("TLS 1.1", form.TLSVersion.Text)
@@ -75,9 +77,9 @@ Public Class CipherSuiteTests
                     Assert.Equal("Preferred TLS version is changed.", form.StatusLabel.Text)
                 End Sub)
             Assert.Equal(3072, Registry.LocalMachine.OpenSubKey(EapTlsKey).GetValue("TlsVersion"))
-            ' Stopped and started again: written, and Running once more.
+            ' Stopped, and started again once it had stopped: written, and Running once more.
             Assert.NotEqual(New Date(2020, 1, 1), File.GetLastWriteTimeUtc(services))
-            Assert.Equal({"EapHost Running"}, File.ReadAllLines(services))
+            Assert.Equal({"EapHost Running 1000"}, File.ReadAllLines(services))
         Finally
             Registry.LocalMachine.DeleteSubKeyTree(EapTlsKey, False)
         End Try
