@@ -165,7 +165,7 @@ Partial Public Class DraviTro
 
     Private Sub OKButton_Click(sender As Object, e As EventArgs) Handles OKButton.Click
         DraviTroTabs.SelectedIndex = 0
-        SaveSettingsSub()
+        If Not SaveSettingsSub() Then StatusLabel.Text = "Can not save settings"
     End Sub
 
     Private Function SaveSettingsSub() As Boolean

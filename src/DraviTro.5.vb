@@ -55,7 +55,7 @@ Partial Public Class DraviTro
                 StatusLabel.Text = "EapHost service is not running."
             End If
             ApplyButton.Enabled = False
-            StatusLabel.Text = "Preferred TLS version is changed."
+            If EapHostRunning Then StatusLabel.Text = "Preferred TLS version is changed."
         Catch ex As Exception
             StatusLabel.Text = ex.Message
         End Try
@@ -130,7 +130,7 @@ Partial Public Class DraviTro
                 End If
                 MyPingInstance.FormHandle.BeginInvoke(New UpdateTesListCB(AddressOf UpdateTestList), CBListViewItem, MyPingInstance.item)
             End Try
-            DiagnosticThreadCount -= 1
+            Threading.Interlocked.Decrement(DiagnosticThreadCount)
             ' The thread that brings the count to zero marks the whole diagnostic run as finished.
             If DiagnosticThreadCount = 0 Then
                 DiagnosticFinished = True

@@ -118,7 +118,7 @@ Partial Class DraviTro
         Me.WLANsLabel.AutoSize = True
         Me.WLANsLabel.ForeColor = System.Drawing.Color.DimGray
         Me.WLANsLabel.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Me.WLANsLabel.Location = New System.Drawing.Point(5, 447)
+        Me.WLANsLabel.Location = New System.Drawing.Point(5, 412)
         Me.WLANsLabel.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.WLANsLabel.Name = "WLANsLabel"
         Me.WLANsLabel.Size = New System.Drawing.Size(281, 17)

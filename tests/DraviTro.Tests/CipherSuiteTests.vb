@@ -95,7 +95,7 @@ Public Class CipherSuiteTests
                 Assert.Equal("TLS 1.0", form.TLSVersion.Text)
                 form.TLSVersion.SelectedIndex = 1
                 Invoke(form, "ApplyButton_Click", form.ApplyButton, EventArgs.Empty)
-                Assert.Equal("Preferred TLS version is changed.", form.StatusLabel.Text)
+                Assert.Equal("EapHost service is not running.", form.StatusLabel.Text)
             End Sub)
         Assert.Null(Registry.LocalMachine.OpenSubKey(EapTlsKey))
         Assert.Equal({"EapHost Stopped"}, File.ReadAllLines(services))
