@@ -509,7 +509,7 @@ Partial Public Class DraviTro
     ''' <summary>
     ''' Handles TextChanged, so typed text also toggles the WLC fields, not only a list selection.
     ''' </summary>
-    Private Sub SecurityType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles SecurityType.TextChanged
+    Private Sub SecurityType_TextChanged(sender As Object, e As EventArgs) Handles SecurityType.TextChanged
         If SecurityType.Text = "EAP-TLS" Then
             WLCLabel.Enabled = False
             WLC.Enabled = False

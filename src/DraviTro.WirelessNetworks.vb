@@ -10,7 +10,7 @@ Imports System.Management
 Partial Public Class DraviTro
     Inherits System.Windows.Forms.Form
 
-    Private Sub DraviTro_Loader(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DraviTro_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
             Dim version As String = ""
@@ -348,14 +348,14 @@ Partial Public Class DraviTro
         Me.Close()
     End Sub
 
-    Private Sub Closer(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub DraviTro_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Stopping the timer keeps a tick from rescanning while the form closes.
         Timer.Enabled = False
     End Sub
     ''' <summary>
     ''' A double-click also switches to the details tab, which is index 1.
     ''' </summary>
-    Private Sub WiFiList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WiFiList.DoubleClick
+    Private Sub WiFiList_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WiFiList.DoubleClick
 
         If WiFiList.SelectedItems.Count = 1 Then
             DisplayDetails(WiFiList.SelectedItems.Item(0).Text, True)
@@ -363,7 +363,7 @@ Partial Public Class DraviTro
 
     End Sub
 
-    Private Sub WiFiList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WiFiList.SelectedIndexChanged
+    Private Sub WiFiList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WiFiList.SelectedIndexChanged
         If WiFiList.SelectedItems.Count = 1 Then
             DisplayDetails(WiFiList.SelectedItems.Item(0).Text, False)
         End If

@@ -41,7 +41,7 @@ Public Class WirelessNetworkTests
                 Assert.True(form.NetworkKey.Enabled)
                 Assert.False(form.VSC.Visible)
                 form.DraviTroTabs.SelectedIndex = 0
-                Invoke(form, "WiFiList_SelectedIndexChanged", form.WiFiList, EventArgs.Empty)
+                Invoke(form, "WiFiList_DoubleClick", form.WiFiList, EventArgs.Empty)
                 Assert.Equal(1, form.DraviTroTabs.SelectedIndex)
             End Sub)
     End Sub
