@@ -100,7 +100,7 @@ Partial Public Class DraviTro
 
     Private Function GetListView(lv As ListView) As String
         Dim strText As New System.Text.StringBuilder
-        Dim iCol As Integer, iRow As Integer, iRational As Integer
+        Dim iCol As Integer, iRow As Integer
         For iCol = 0 To lv.Columns.Count - 1
             strText.Append(lv.Columns(iCol).Text)
             ' Each cell, including the last one, is followed by a tab, and each row ends with
@@ -109,10 +109,10 @@ Partial Public Class DraviTro
         Next
         strText.Append(vbCrLf)
         For iRow = 0 To lv.Items.Count - 1
-            For iRational = 0 To lv.Columns.Count - 1
+            For iCol = 0 To lv.Columns.Count - 1
                 ' Every item needs a subitem for each column. A shorter item throws, and the
                 ' caller shows the message in the status bar.
-                strText.Append(lv.Items(iRow).SubItems(iRational).Text)
+                strText.Append(lv.Items(iRow).SubItems(iCol).Text)
                 strText.Append(vbTab)
             Next
             strText.Append(vbCrLf)
@@ -280,7 +280,7 @@ Partial Public Class DraviTro
         Return sReturn
     End Function
 
-#Region "Pwrusrmgr"
+#Region "Cached Credentials"
     Private Sub GetCachedCredentials()
         Try
             Dim subKey As String = "Software\Microsoft\EAPOL\UserEapInfo"
@@ -360,15 +360,15 @@ Partial Public Class DraviTro
     End Sub
 
     Private Function GetInterfaceName(ByVal InterfaceId As String) As String
-        Dim eaName As String
+        Dim adapterName As String
         ' Map pseudonames.
         Dim subkey As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\NetworkCards"
         Dim regKey As RegistryKey = Registry.LocalMachine
 
         If SystemLocale.Name = "zh-CN" Then
-            eaName = "未知"
+            adapterName = "未知"
         Else
-            eaName = "Unknown"
+            adapterName = "Unknown"
         End If
 
         Dim tRegKey As RegistryKey
@@ -379,10 +379,10 @@ Partial Public Class DraviTro
             ' "Unknown" is returned. A missing NetworkCards key throws, which the caller catches
             ' for each interface.
             If tRegKey.GetValue("ServiceName") = InterfaceId Then
-                eaName = tRegKey.GetValue("Description").ToString.Trim
+                adapterName = tRegKey.GetValue("Description").ToString.Trim
             End If
         Next
-        Return eaName
+        Return adapterName
     End Function
 
     Private Sub DeleteCredential(ByVal Value As String)

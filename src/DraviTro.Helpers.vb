@@ -116,7 +116,7 @@ Partial Public Class DraviTro
                 CBListViewItem.SubItems.Add(IIf(MyPingInstance.Host <> "", CStr(Math.Round(total / 10)) & " ms (" & MyPingInstance.Host & ")", "N/A"))
                 ' BeginInvoke runs the update on the form's UI thread. item is the index of the
                 ' TestList row to replace and must already exist.
-                MyPingInstance.FormHandle.BeginInvoke(New UpdateTesListCB(AddressOf UpdateTestList), CBListViewItem, MyPingInstance.item)
+                MyPingInstance.FormHandle.BeginInvoke(New UpdateTestListCB(AddressOf UpdateTestList), CBListViewItem, MyPingInstance.item)
             Catch
                 CBListViewItem = New System.Windows.Forms.ListViewItem
                 CBListViewItem.ImageIndex = 3
@@ -128,7 +128,7 @@ Partial Public Class DraviTro
                 Else
                     CBListViewItem.SubItems.Add("Failed")
                 End If
-                MyPingInstance.FormHandle.BeginInvoke(New UpdateTesListCB(AddressOf UpdateTestList), CBListViewItem, MyPingInstance.item)
+                MyPingInstance.FormHandle.BeginInvoke(New UpdateTestListCB(AddressOf UpdateTestList), CBListViewItem, MyPingInstance.item)
             End Try
             Threading.Interlocked.Decrement(DiagnosticThreadCount)
             ' The thread that brings the count to zero marks the whole diagnostic run as finished.
@@ -141,7 +141,7 @@ Partial Public Class DraviTro
             ' When called off the UI thread, this method invokes itself on the form and does the
             ' replacement there.
             If My.Forms.DraviTro.TestList.InvokeRequired Then
-                Dim InvokeDelegate As New UpdateTesListCB(AddressOf UpdateTestList)
+                Dim InvokeDelegate As New UpdateTestListCB(AddressOf UpdateTestList)
                 My.Forms.DraviTro.Invoke(InvokeDelegate, New Object() {CBListViewItem, item})
             Else
                 SyncLock (My.Forms.DraviTro.TestList)
@@ -174,7 +174,7 @@ Partial Public Class DraviTro
 
     End Class
 
-#Region "CertHide"
+#Region "Cipher Suites"
     Public Structure CRYPT_CONTEXT_FUNCTIONS
         Dim cFunctions As UInt32
         Dim rgpszFunctions As IntPtr
@@ -219,6 +219,6 @@ Partial Public Class DraviTro
         Public item As Integer
     End Structure
 
-    Public Delegate Sub UpdateTesListCB(ByVal CBListViewItem As System.Windows.Forms.ListViewItem, ByVal item As Integer)
+    Public Delegate Sub UpdateTestListCB(ByVal CBListViewItem As System.Windows.Forms.ListViewItem, ByVal item As Integer)
 
 End Class

@@ -532,24 +532,24 @@ Partial Public Class DraviTro
         Dim query As New SelectQuery("SELECT * FROM Win32_NetworkAdapter WHERE ConfigManagerErrorCode != NULL and NetConnectionId != NULL")
         Dim search As New ManagementObjectSearcher(query)
         WirelessInterface.Items.Clear()
-        Dim carName As String
+        Dim adapterName As String
         Dim info As ManagementObject
         Using searchResults = search.Get().GetEnumerator
             While searchResults.MoveNext
                 info = searchResults.Current
-                carName = DirectCast(info("Name"), String)
+                adapterName = DirectCast(info("Name"), String)
 
                 ' Names are lowercased first, so "Bluetooth" and "Virtual" adapters are
                 ' excluded whatever their case.
-                If carName.ToLowerInvariant.Contains("bluetooth") Or carName.ToLowerInvariant.Contains("virtual") Then
+                If adapterName.ToLowerInvariant.Contains("bluetooth") Or adapterName.ToLowerInvariant.Contains("virtual") Then
                     'do nothing
                 Else
                     ' Adapters that do not look wireless are still listed; they just never
                     ' become PreferredNetwork.
-                    If carName.ToLowerInvariant.Contains("wireless") Or carName.ToLowerInvariant.Contains("802.11") Or carName.ToLowerInvariant.Contains("wifi") Then
-                        PreferredNetwork = carName
+                    If adapterName.ToLowerInvariant.Contains("wireless") Or adapterName.ToLowerInvariant.Contains("802.11") Or adapterName.ToLowerInvariant.Contains("wifi") Then
+                        PreferredNetwork = adapterName
                     End If
-                    WirelessInterface.Items.Add(carName)
+                    WirelessInterface.Items.Add(adapterName)
                 End If
             End While
         End Using
