@@ -170,24 +170,23 @@ Partial Public Class DraviTro
 
     Private Function SaveSettingsSub() As Boolean
         Dim sDelIni As String
-        Dim sINIFileOrig As String = sINIFile
         sDelIni = sINIFile.Replace(".ini", ".old.ini")
         Try
-            If Dir(sINIFileOrig) <> "" Then
+            If Dir(sINIFile) <> "" Then
                 If Dir(sDelIni) = "" Then
                     ' Only one backup is kept. The older .old.ini is deleted first, because Rename
                     ' throws when the target exists. For example, "DraviTro.ini" becomes
                     ' "DraviTro.old.ini".
-                    Rename(sINIFileOrig, sDelIni)
+                    Rename(sINIFile, sDelIni)
                 Else
                     My.Computer.FileSystem.DeleteFile(sDelIni)
-                    Rename(sINIFileOrig, sDelIni)
+                    Rename(sINIFile, sDelIni)
                 End If
             End If
 
             ' If writing fails after the rename, only the .old.ini copy holds the previous
             ' settings, and False is returned.
-            Dim file As New System.IO.StreamWriter(sINIFileOrig)
+            Dim file As New System.IO.StreamWriter(sINIFile)
             ' sGetINI splits lines on CRLF only, whatever the platform's own line end is.
             file.NewLine = vbCrLf
             ' Write settings to file.
@@ -206,8 +205,6 @@ Partial Public Class DraviTro
     End Function
 
     Public Function Read_Settings() As Integer
-        Dim regex_string As New Regex("[a-z]", RegexOptions.IgnoreCase)
-
         Try
             If Dir(sINIFile) <> "" Then
                 ISPHomepage.Text = sGetINI(sINIFile, "DraviTro", "ISPHomepage", "", False)
@@ -720,7 +717,7 @@ Partial Public Class DraviTro
             ' Passing a zero size and a null pointer makes the API allocate the buffer itself.
             ' That buffer must be released with BCryptFreeBuffer, as done below. On a nonzero
             ' status the current list is left as it is.
-            Dim NTSTATUS As UInteger = BCryptEnumContextFunctions(1, "SSL", NCRYPT_SCHANNEL_INTERFACE, dwBytes, pBytes)
+            Dim NTSTATUS As UInteger = BCryptEnumContextFunctions(CRYPT_LOCAL, "SSL", NCRYPT_SCHANNEL_INTERFACE, dwBytes, pBytes)
             If NTSTATUS = 0 Then
                 cs = CType(Marshal.PtrToStructure(pBytes, GetType(CRYPT_CONTEXT_FUNCTIONS)), CRYPT_CONTEXT_FUNCTIONS)
                 Dim ptr As IntPtr = cs.rgpszFunctions
@@ -829,7 +826,7 @@ Partial Public Class DraviTro
                     ' The system table is changed before the list, and the list is reordered only
                     ' when the call returns 0, so the list keeps showing the order the system
                     ' holds.
-                    Dim NTSTATUS As UInteger = BCryptAddContextFunction(1, "SSL", NCRYPT_SCHANNEL_INTERFACE, DraggedCSItem.Name, lvi.Index)
+                    Dim NTSTATUS As UInteger = BCryptAddContextFunction(CRYPT_LOCAL, "SSL", NCRYPT_SCHANNEL_INTERFACE, DraggedCSItem.Name, lvi.Index)
                     If NTSTATUS = 0 Then
                         CipherSuiteList.Items.Remove(DraggedCSItem)
                         CipherSuiteList.Items.Insert(lvi.Index, DraggedCSItem)
@@ -841,7 +838,7 @@ Partial Public Class DraviTro
                         StatusLabel.Text = "Cannot change priority of '" + DraggedCSItem.Name + "'"
                     End If
                 Else
-                    Dim NTSTATUS As UInteger = BCryptAddContextFunction(1, "SSL", NCRYPT_SCHANNEL_INTERFACE, DraggedCSItem.Name, lvi.Index + 1)
+                    Dim NTSTATUS As UInteger = BCryptAddContextFunction(CRYPT_LOCAL, "SSL", NCRYPT_SCHANNEL_INTERFACE, DraggedCSItem.Name, lvi.Index + 1)
                     If NTSTATUS = 0 Then
                         CipherSuiteList.Items.Remove(DraggedCSItem)
                         CipherSuiteList.Items.Insert(lvi.Index + 1, DraggedCSItem)
@@ -854,9 +851,9 @@ Partial Public Class DraviTro
                     End If
                 End If
             End If
-            ' InlineAssignHelper sets LineBefore to -1 and returns -1 for LineAfter, so both
-            ' insertion markers are hidden.
-            CipherSuiteList.LineAfter = InlineAssignHelper(CipherSuiteList.LineBefore, -1)
+            ' Both insertion markers are hidden.
+            CipherSuiteList.LineBefore = -1
+            CipherSuiteList.LineAfter = -1
             CipherSuiteList.Invalidate()
         Finally
             ' Runs on every exit, including the early Return when no row is under the pointer, so
@@ -866,11 +863,6 @@ Partial Public Class DraviTro
         End Try
     End Sub
 
-    Private Shared Function InlineAssignHelper(Of T)(ByRef target As T, ByVal value As T) As T
-        target = value
-        Return value
-    End Function
-
 #End Region
 
 
@@ -878,8 +870,6 @@ Partial Public Class DraviTro
 
     Private Sub GetTLSVersion()
         Dim subKey As String = "SYSTEM\CurrentControlSet\Services\RasMan\PPP\EAP\13"
-
-        Dim regKey As RegistryKey = Registry.LocalMachine
 
         If Registry.LocalMachine.OpenSubKey(subKey) IsNot Nothing Then
             Dim regCurrentKey As RegistryKey = Registry.LocalMachine.OpenSubKey(subKey)

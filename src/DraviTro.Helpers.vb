@@ -93,7 +93,7 @@ Partial Public Class DraviTro
         Public Sub PingThread()
             Dim iTimes As Integer = 1
             Dim total As Integer = 0
-            Dim CBListViewItem As New System.Windows.Forms.ListViewItem
+            Dim CBListViewItem As System.Windows.Forms.ListViewItem
             Try
                 If MyPingInstance.Host <> "" Then
                     ' A ping that is not answered throws too, so the host gets the red Failed row.

@@ -264,8 +264,7 @@ Partial Public Class DraviTro
             WiFiList.Items.Clear()
             Dim MyItem As ListViewItem
             For Each wlanIface As WlanClient.WlanInterface In client1.Interfaces
-                For Each network As Wlan.WlanAvailableNetwork In wlanIface.GetAvailableNetworkList(Wlan.WlanGetAvailableNetworkFlags.IncludeAllAdhocProfiles)
-                    Dim wlanNetwork As Wlan.WlanAvailableNetwork = network
+                For Each wlanNetwork As Wlan.WlanAvailableNetwork In wlanIface.GetAvailableNetworkList(Wlan.WlanGetAvailableNetworkFlags.IncludeAllAdhocProfiles)
                     Try
                         Dim ssid1 As String = System.Text.Encoding.UTF8.GetString(wlanNetwork.dot11Ssid.SSID).Replace(vbNullChar, "")
                         MyItem = New ListViewItem()
@@ -279,8 +278,8 @@ Partial Public Class DraviTro
                         ' (1.5 rounded), and 0 gives -1, which a ListView shows as no image.
                         ' The image list needs indexes 0 to 4.
                         MyItem.ImageIndex = wlanNetwork.wlanSignalQuality / 20 - 1
-                        MyItem.Name = System.Text.Encoding.UTF8.GetString(wlanNetwork.dot11Ssid.SSID).Replace(vbNullChar, "")
-                        MyItem.Text = System.Text.Encoding.UTF8.GetString(wlanNetwork.dot11Ssid.SSID).Replace(vbNullChar, "")
+                        MyItem.Name = ssid1
+                        MyItem.Text = ssid1
                         MyItem.SubItems.Add(Dot11BssTypes(wlanNetwork.dot11BssType))
                         MyItem.SubItems.Add(Dot11AuthAlgorithm(wlanNetwork.dot11DefaultAuthAlgorithm))
                         MyItem.SubItems.Add(Dot11CipherAlgorithms(wlanNetwork.dot11DefaultCipherAlgorithm))
@@ -333,7 +332,6 @@ Partial Public Class DraviTro
 
         Dim enumResult As String = String.Empty
         Dim enumList() As String = [Enum].GetNames(_enum)
-        Dim enumValues() As Integer = CType([Enum].GetValues(_enum), Integer())
         For i As Integer = 0 To enumList.Length - 1
             If (enumList(i) = name) Then
                 enumResult = enumList(i)
