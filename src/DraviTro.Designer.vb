@@ -62,7 +62,7 @@ Partial Class DraviTro
         Me.CachedCredentialsList = New System.Windows.Forms.ListView()
         Me.NetInterface = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.NetName = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.DiagnsticSettingsGroup = New System.Windows.Forms.GroupBox()
+        Me.DiagnosticSettingsGroup = New System.Windows.Forms.GroupBox()
         Me.OKButton = New System.Windows.Forms.Button()
         Me.InternetHost = New System.Windows.Forms.TextBox()
         Me.ISPHomepage = New System.Windows.Forms.TextBox()
@@ -93,7 +93,7 @@ Partial Class DraviTro
         Me.SelectedWiFiGroup.SuspendLayout()
         Me.SettingsTab.SuspendLayout()
         Me.CredentialsGroup.SuspendLayout()
-        Me.DiagnsticSettingsGroup.SuspendLayout()
+        Me.DiagnosticSettingsGroup.SuspendLayout()
         Me.InterfaceSettingsGroup.SuspendLayout()
         Me.CipherSuitesTab.SuspendLayout()
         Me.SuspendLayout()
@@ -677,7 +677,7 @@ Partial Class DraviTro
         '
         Me.SettingsTab.BackColor = System.Drawing.SystemColors.Control
         Me.SettingsTab.Controls.Add(Me.CredentialsGroup)
-        Me.SettingsTab.Controls.Add(Me.DiagnsticSettingsGroup)
+        Me.SettingsTab.Controls.Add(Me.DiagnosticSettingsGroup)
         Me.SettingsTab.Controls.Add(Me.InterfaceSettingsGroup)
         Me.SettingsTab.Location = New System.Drawing.Point(4, 25)
         Me.SettingsTab.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
@@ -765,24 +765,24 @@ Partial Class DraviTro
         Me.NetName.Text = "Network Profile"
         Me.NetName.Width = 132
         '
-        'DiagnsticSettingsGroup
+        'DiagnosticSettingsGroup
         '
-        Me.DiagnsticSettingsGroup.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.DiagnosticSettingsGroup.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.DiagnsticSettingsGroup.BackColor = System.Drawing.SystemColors.Control
-        Me.DiagnsticSettingsGroup.Controls.Add(Me.OKButton)
-        Me.DiagnsticSettingsGroup.Controls.Add(Me.InternetHost)
-        Me.DiagnsticSettingsGroup.Controls.Add(Me.ISPHomepage)
-        Me.DiagnsticSettingsGroup.Controls.Add(Me.InternetHostLabel)
-        Me.DiagnsticSettingsGroup.Controls.Add(Me.ISPHomepageLabel)
-        Me.DiagnsticSettingsGroup.Location = New System.Drawing.Point(8, 80)
-        Me.DiagnsticSettingsGroup.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
-        Me.DiagnsticSettingsGroup.Name = "DiagnsticSettingsGroup"
-        Me.DiagnsticSettingsGroup.Padding = New System.Windows.Forms.Padding(4, 4, 4, 4)
-        Me.DiagnsticSettingsGroup.Size = New System.Drawing.Size(547, 128)
-        Me.DiagnsticSettingsGroup.TabIndex = 1
-        Me.DiagnsticSettingsGroup.TabStop = False
-        Me.DiagnsticSettingsGroup.Text = "Diagnostic Settings"
+        Me.DiagnosticSettingsGroup.BackColor = System.Drawing.SystemColors.Control
+        Me.DiagnosticSettingsGroup.Controls.Add(Me.OKButton)
+        Me.DiagnosticSettingsGroup.Controls.Add(Me.InternetHost)
+        Me.DiagnosticSettingsGroup.Controls.Add(Me.ISPHomepage)
+        Me.DiagnosticSettingsGroup.Controls.Add(Me.InternetHostLabel)
+        Me.DiagnosticSettingsGroup.Controls.Add(Me.ISPHomepageLabel)
+        Me.DiagnosticSettingsGroup.Location = New System.Drawing.Point(8, 80)
+        Me.DiagnosticSettingsGroup.Margin = New System.Windows.Forms.Padding(4, 4, 4, 4)
+        Me.DiagnosticSettingsGroup.Name = "DiagnosticSettingsGroup"
+        Me.DiagnosticSettingsGroup.Padding = New System.Windows.Forms.Padding(4, 4, 4, 4)
+        Me.DiagnosticSettingsGroup.Size = New System.Drawing.Size(547, 128)
+        Me.DiagnosticSettingsGroup.TabIndex = 1
+        Me.DiagnosticSettingsGroup.TabStop = False
+        Me.DiagnosticSettingsGroup.Text = "Diagnostic Settings"
         '
         'OKButton
         '
@@ -1022,8 +1022,8 @@ Partial Class DraviTro
         Me.SelectedWiFiGroup.PerformLayout()
         Me.SettingsTab.ResumeLayout(False)
         Me.CredentialsGroup.ResumeLayout(False)
-        Me.DiagnsticSettingsGroup.ResumeLayout(False)
-        Me.DiagnsticSettingsGroup.PerformLayout()
+        Me.DiagnosticSettingsGroup.ResumeLayout(False)
+        Me.DiagnosticSettingsGroup.PerformLayout()
         Me.InterfaceSettingsGroup.ResumeLayout(False)
         Me.InterfaceSettingsGroup.PerformLayout()
         Me.CipherSuitesTab.ResumeLayout(False)

@@ -111,8 +111,8 @@ Partial Public Class DraviTro
                 GetCachedCredentials()
             Else
                 CredentialsGroup.Visible = False
-                DiagnsticSettingsGroup.Height = 267
-                DiagnsticSettingsGroup.Anchor = CType((((AnchorStyles.Top Or AnchorStyles.Bottom) _
+                DiagnosticSettingsGroup.Height = 267
+                DiagnosticSettingsGroup.Anchor = CType((((AnchorStyles.Top Or AnchorStyles.Bottom) _
                                 Or AnchorStyles.Left) Or AnchorStyles.Right), AnchorStyles)
             End If
 

@@ -57,7 +57,7 @@ Partial Public Class DraviTro
     Friend WithEvents VSC As System.Windows.Forms.CheckBox
     Friend WithEvents ReportSaveFileDialog As System.Windows.Forms.SaveFileDialog
     Friend WithEvents SignalList As System.Windows.Forms.ImageList
-    Friend WithEvents DiagnsticSettingsGroup As GroupBox
+    Friend WithEvents DiagnosticSettingsGroup As GroupBox
     Friend WithEvents ISPHomepageLabel As Label
     Friend WithEvents InternetHost As TextBox
     Friend WithEvents ISPHomepage As TextBox
@@ -102,7 +102,7 @@ Partial Public Class DraviTro
     Dim isWin10 As Boolean = False
 #End Region
 
-#Region "Variables for the Disconnect / Reconnect Process"
+#Region "Variables for the Disable / Enable Process"
     ''' <summary>
     ''' Field initializers run before InitializeComponent in New. If a resource name does not match
     ''' an embedded file, the Bitmap constructor fails and the form cannot be created. A bitmap
