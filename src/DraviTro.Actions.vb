@@ -130,12 +130,12 @@ Partial Public Class DraviTro
             Dim stream As System.Net.Sockets.NetworkStream = client.GetStream()
 
             ' Send a request to the server
-            Dim request As [Byte]() = Encoding.ASCII.GetBytes("GET / HTTP/1.0 " + vbCrLf + "Host: " + sURL + vbCrLf + vbCrLf)
+            Dim request As Byte() = Encoding.ASCII.GetBytes("GET / HTTP/1.0 " + vbCrLf + "Host: " + sURL + vbCrLf + vbCrLf)
             ' Send the message to the connected TcpServer.
             stream.Write(request, 0, request.Length)
 
             ' Read the first batch of the TcpServer response bytes.
-            Dim buffer As [Byte]() = New [Byte](client.ReceiveBufferSize - 1) {}
+            Dim buffer As Byte() = New Byte(client.ReceiveBufferSize - 1) {}
             Dim count As Integer = stream.Read(buffer, 0, client.ReceiveBufferSize)
             Dim response As String = Encoding.ASCII.GetString(buffer)
 

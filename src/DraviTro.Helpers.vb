@@ -169,7 +169,7 @@ Partial Public Class DraviTro
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             ' This is a plain string comparison of the chosen column, so "100 ms" sorts before "23
             ' ms". col must be less than each item's SubItems count.
-            Return [String].Compare(CType(x, ListViewItem).SubItems(col).Text, CType(y, ListViewItem).SubItems(col).Text)
+            Return String.Compare(CType(x, ListViewItem).SubItems(col).Text, CType(y, ListViewItem).SubItems(col).Text)
         End Function
 
     End Class

@@ -15,7 +15,7 @@ Partial Public Class DraviTro
         Try
             Dim version As String = ""
             If Process.GetProcessesByName(Process.GetCurrentProcess().ProcessName).Length > 1 Then
-                Application.[Exit]()
+                Application.Exit()
             End If
             ListViewHelper.EnableDoubleBuffer(Me.CachedCredentialsList)
             ListViewHelper.EnableDoubleBuffer(Me.WiFiList)
