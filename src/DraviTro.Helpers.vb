@@ -51,11 +51,11 @@ Partial Public Class DraviTro
                 ServiceController.Stop()
                 ServiceController.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped)
                 ServiceController.Start()
+                StatusLabel.Text = "Preferred TLS version is changed."
             Else
                 StatusLabel.Text = "EapHost service is not running."
             End If
             ApplyButton.Enabled = False
-            If EapHostRunning Then StatusLabel.Text = "Preferred TLS version is changed."
         Catch ex As Exception
             StatusLabel.Text = ex.Message
         End Try
